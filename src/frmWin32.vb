@@ -13,7 +13,7 @@ Public Class frmWin32
 
     Private Sub LineUp()
 
-        Using StrmIN As New System.IO.FileStream("WMIs.csv", IO.FileMode.Open)
+        Using StrmIN As New System.IO.FileStream("WMIs.csv", IO.FileMode.Open, IO.FileAccess.Read)
 
             Using SR As New StreamReader(StrmIN)
 
@@ -22,6 +22,7 @@ Public Class frmWin32
                     Dim Line As String = SR.ReadLine
                     ' Column 0 names a group node and column 1 names a leaf placed under it.
                     Dim Cols() As String = Line.Split(";"c)
+                    If Cols.Length < 2 Then Continue While
 
                     Dim parentNode As TreeNode
                     ' Nodes are looked up by Name, so lines that share a group reuse one branch.
