@@ -48,15 +48,12 @@ Public Class UpdaterTests
 
     <Fact>
     Public Sub LoadShowsEachGroupOfWMIsCsvWithItsClasses()
-        Using form As frmWin32 = Shown()
+        ' Another reader holds WMIs.csv open and lets others only read it, as a read-only file does.
+        Using reader As New IO.FileStream("WMIs.csv", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read), form As frmWin32 = Shown()
             Dim tree As TreeView = CType(form.Controls("twWMIs"), TreeView)
             Assert.Equal({"Network", "Operating System"}, tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
             Assert.Equal({"Win32_NetworkAdapterConfiguration"}, Leaves(tree.Nodes(0)))
             Assert.Equal({"Win32_OperatingSystem", "Win32_Process"}, Leaves(tree.Nodes(1)))
-        End Using
-        ' Another reader that lets others only read, as a read-only file does.
-        Using reader As New IO.FileStream("WMIs.csv", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read), form As frmWin32 = Shown()
-            Assert.Equal(2, CType(form.Controls("twWMIs"), TreeView).Nodes.Count)
         End Using
     End Sub
 
