@@ -50,7 +50,6 @@ Public Class frmWin32
 
     Private Sub twWMIs_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles twWMIs.AfterSelect
 
-        Dim mySelectedNode As TreeNode = e.Node
         ' Only leaves run a query; group nodes with children are ignored.
         If e.Node.GetNodeCount(True) > 0 Then
             Exit Sub
@@ -58,7 +57,7 @@ Public Class frmWin32
 
         Me.pgObject.SelectedObject = Nothing
 
-        MOScreator(mySelectedNode.Text)
+        MOScreator(e.Node.Text)
         FillObjects()
 
     End Sub
